@@ -24,8 +24,8 @@ Public Structure KeyboardStateInfo
     Private Clear As Boolean
     ''' <summary>
     ''' Several Keys names share one value, for example Enter and Return, Prior and PageUp, Next
-    ''' and PageDown, and CapsLock and Capital. Each name has its own field, but a given value
-    ''' reaches only one of them on any read or write.
+    ''' and PageDown, and CapsLock and Capital. Each name has its own field, and SetKey sets the
+    ''' fields of every name of a value, so a read finds the key whichever name it looks up.
     ''' </summary>
     Private Enter As Boolean
     ''' <summary>
@@ -253,8 +253,8 @@ Public Structure KeyboardStateInfo
     ''' <param name="value">The new value for the key.</param>
     ''' <remarks>Should only be called by the input helper classes.</remarks>
     Friend Sub SetKey(ByVal key As Keys, ByVal value As Boolean)
-        ' Select Case runs only the first case whose value matches, so the order of the cases
-        ' decides which field a shared value sets. Values that match no case are ignored
+        ' Select Case runs only the first case whose value matches, so the first case of a shared
+        ' value sets the fields of all its names. Values that match no case are ignored
         ' without error, and that includes key codes combined with modifier bits.
         Select Case key
             Case Keys.None : Me.None = value
@@ -268,31 +268,31 @@ Public Structure KeyboardStateInfo
             Case Keys.Tab : Me.Tab = value
             Case Keys.LineFeed : Me.LineFeed = value
             Case Keys.Clear : Me.Clear = value
-            Case Keys.Enter : Me.Enter = value
+            Case Keys.Enter : Me.Enter = value : Me.Return = value
             Case Keys.Return : Me.Return = value
             Case Keys.ShiftKey : Me.ShiftKey = value
             Case Keys.ControlKey : Me.ControlKey = value
             Case Keys.Menu : Me.Menu = value
             Case Keys.Pause : Me.Pause = value
-            Case Keys.CapsLock : Me.CapsLock = value
+            Case Keys.CapsLock : Me.CapsLock = value : Me.Capital = value
             Case Keys.Capital : Me.Capital = value
-            Case Keys.HangulMode : Me.HangulMode = value
+            Case Keys.HangulMode : Me.HangulMode = value : Me.HanguelMode = value : Me.KanaMode = value
             Case Keys.HanguelMode : Me.HanguelMode = value
             Case Keys.KanaMode : Me.KanaMode = value
             Case Keys.JunjaMode : Me.JunjaMode = value
             Case Keys.FinalMode : Me.FinalMode = value
-            Case Keys.KanjiMode : Me.KanjiMode = value
+            Case Keys.KanjiMode : Me.KanjiMode = value : Me.HanjaMode = value
             Case Keys.HanjaMode : Me.HanjaMode = value
             Case Keys.Escape : Me.Escape = value
             Case Keys.IMEConvert : Me.IMEConvert = value
             Case Keys.IMENonconvert : Me.IMENonconvert = value
-            Case Keys.IMEAccept : Me.IMEAccept = value
+            Case Keys.IMEAccept : Me.IMEAccept = value : Me.IMEAceept = value
             Case Keys.IMEAceept : Me.IMEAceept = value
             Case Keys.IMEModeChange : Me.IMEModeChange = value
             Case Keys.Space : Me.Space = value
-            Case Keys.Prior : Me.Prior = value
+            Case Keys.Prior : Me.Prior = value : Me.PageUp = value
             Case Keys.PageUp : Me.PageUp = value
-            Case Keys.PageDown : Me.PageDown = value
+            Case Keys.PageDown : Me.PageDown = value : Me.Next = value
             Case Keys.Next : Me.Next = value
             Case Keys.End : Me.End = value
             Case Keys.Home : Me.Home = value
@@ -303,7 +303,7 @@ Public Structure KeyboardStateInfo
             Case Keys.Select : Me.Select = value
             Case Keys.Print : Me.Print = value
             Case Keys.Execute : Me.Execute = value
-            Case Keys.Snapshot : Me.Snapshot = value
+            Case Keys.Snapshot : Me.Snapshot = value : Me.PrintScreen = value
             Case Keys.PrintScreen : Me.PrintScreen = value
             Case Keys.Insert : Me.Insert = value
             Case Keys.Delete : Me.Delete = value
@@ -414,26 +414,26 @@ Public Structure KeyboardStateInfo
             Case Keys.SelectMedia : Me.SelectMedia = value
             Case Keys.LaunchApplication1 : Me.LaunchApplication1 = value
             Case Keys.LaunchApplication2 : Me.LaunchApplication2 = value
-            Case Keys.OemSemicolon : Me.OemSemicolon = value
+            Case Keys.OemSemicolon : Me.OemSemicolon = value : Me.Oem1 = value
             Case Keys.Oem1 : Me.Oem1 = value
             Case Keys.Oemplus : Me.Oemplus = value
             Case Keys.Oemcomma : Me.Oemcomma = value
             Case Keys.OemMinus : Me.OemMinus = value
             Case Keys.OemPeriod : Me.OemPeriod = value
-            Case Keys.Oem2 : Me.Oem2 = value
+            Case Keys.Oem2 : Me.Oem2 = value : Me.OemQuestion = value
             Case Keys.OemQuestion : Me.OemQuestion = value
-            Case Keys.Oem3 : Me.Oem3 = value
+            Case Keys.Oem3 : Me.Oem3 = value : Me.Oemtilde = value
             Case Keys.Oemtilde : Me.Oemtilde = value
-            Case Keys.Oem4 : Me.Oem4 = value
+            Case Keys.Oem4 : Me.Oem4 = value : Me.OemOpenBrackets = value
             Case Keys.OemOpenBrackets : Me.OemOpenBrackets = value
-            Case Keys.OemPipe : Me.OemPipe = value
+            Case Keys.OemPipe : Me.OemPipe = value : Me.Oem5 = value
             Case Keys.Oem5 : Me.Oem5 = value
-            Case Keys.OemCloseBrackets : Me.OemCloseBrackets = value
+            Case Keys.OemCloseBrackets : Me.OemCloseBrackets = value : Me.Oem6 = value
             Case Keys.Oem6 : Me.Oem6 = value
-            Case Keys.OemQuotes : Me.OemQuotes = value
+            Case Keys.OemQuotes : Me.OemQuotes = value : Me.Oem7 = value
             Case Keys.Oem7 : Me.Oem7 = value
             Case Keys.Oem8 : Me.Oem8 = value
-            Case Keys.OemBackslash : Me.Oem102 = value
+            Case Keys.OemBackslash : Me.Oem102 = value : Me.OemBackslash = value
             Case Keys.OemBackslash : Me.OemBackslash = value
             Case Keys.ProcessKey : Me.ProcessKey = value
             Case Keys.Packet : Me.Packet = value

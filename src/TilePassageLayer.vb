@@ -1,0 +1,5 @@
+''' <summary>
+''' The layer through which a tile can be passed, as held by TiledBackgroundTile.Passable.
+''' </summary>
+Public Class TilePassageLayer
+End Class
