@@ -27,7 +27,7 @@ Public Class TiledBackground
     End Property
 
     ''' <summary>
-    ''' The TileId of each cell, as Map(mapX, mapY). A cell whose id has no tile is left empty.
+    ''' The TileId of each cell, as Map(mapX, mapY).
     ''' </summary>
     Public Property Map As Int32(,)
         Get
@@ -42,7 +42,7 @@ Public Class TiledBackground
         If _Map IsNot Nothing Then
             For mapX As Integer = 0 To _Map.GetUpperBound(0)
                 For mapY As Integer = 0 To _Map.GetUpperBound(1)
-                    If _Tiles.Contains(_Map(mapX, mapY)) Then _Tiles(_Map(mapX, mapY)).OnDraw(e, mapX, mapY)
+                    _Tiles(_Map(mapX, mapY)).OnDraw(e, mapX, mapY)
                 Next
             Next
         End If

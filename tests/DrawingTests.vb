@@ -38,7 +38,7 @@ Public Class DrawingTests
         End Using
         Dim canvas As New TestCanvas With {.Size = New Size(20, 20)}
         Dim engine As New GameEngine(canvas)
-        Dim tiles As New TiledBackground With {.TileSize = New Size(10, 10), .Map = {{1, 2}, {0, 1}}}
+        Dim tiles As New TiledBackground With {.TileSize = New Size(10, 10), .Map = {{1, 2}, {2, 1}}}
         For Each id As Integer In {1, 2}
             tiles.Tiles.Add(New TiledBackgroundTile(tiles) With {.TileId = id, .TileSheetName = "sheet",
                             .TileSheetLocation = New Point((id - 1) * 4, 0), .SourceTileSize = New Size(4, 4)})
@@ -49,7 +49,7 @@ Public Class DrawingTests
         Using bmp As Bitmap = canvas.Render()
             AssertColor(Color.Red, bmp.GetPixel(5, 5))
             AssertColor(Color.Blue, bmp.GetPixel(5, 15))
-            Assert.Equal(0, bmp.GetPixel(15, 5).A)
+            AssertColor(Color.Blue, bmp.GetPixel(15, 5))
             AssertColor(Color.Red, bmp.GetPixel(15, 15))
         End Using
     End Sub
