@@ -8,7 +8,7 @@ Public Class DataBank
         _DataDictionaries = New Dictionary(Of Type, Dictionary(Of String, Object))
     End Sub
     Public Shared Function Load(ByVal fromFile As String) As DataBank
-        Dim bf As New BinaryFormatter
+        Dim bf As New BinaryFormatter With {.Binder = New SavedTypesBinder}
         Using fs As FileStream = File.Open(fromFile, FileMode.Open)
             Return bf.Deserialize(fs)
         End Using
@@ -67,4 +67,26 @@ Public Class DataBank
         _DataDictionaries.Add(ofType, d)
         Return d
     End Function
+
+    ''' <summary>
+    ''' Lets Load build only the types that Save writes for a bank of plain values (numbers,
+    ''' Boolean, Char, String, Decimal, DateTime, TimeSpan and their arrays), so a changed file
+    ''' cannot make the formatter create objects of any other type.
+    ''' </summary>
+    Private Class SavedTypesBinder
+        Inherits SerializationBinder
+        Private Shared _Allowed As Type() = {GetType(DataBank),
+            GetType(Dictionary(Of Type, Dictionary(Of String, Object))),
+            GetType(KeyValuePair(Of Type, Dictionary(Of String, Object))),
+            GetType(Dictionary(Of String, Object)), GetType(KeyValuePair(Of String, Object)),
+            EqualityComparer(Of Type).Default.GetType(), EqualityComparer(Of String).Default.GetType(),
+            GetType(Type).Assembly.GetType("System.UnitySerializationHolder")}
+
+        Public Overrides Function BindToType(assemblyName As String, typeName As String) As Type
+            For Each t As Type In _Allowed
+                If t.FullName = typeName Then Return t
+            Next
+            Throw New SerializationException("DataBank.Load does not build the type " & typeName)
+        End Function
+    End Class
 End Class

@@ -59,7 +59,8 @@ Public Class GameEngine
 
     Private Sub _FrameTimer_Tick(sender As Object, e As EventArgs) Handles _FrameTimer.Tick
         If _CurrentScene Is Nothing Then Return
-        Dim objects As List(Of GameObject) = _CurrentScene.GameObjects
+        ' A copy, so that objects may leave or join the scene while they are told of the frame.
+        Dim objects As New List(Of GameObject)(_CurrentScene.GameObjects)
         For Each obj As GameObject In objects
             If obj.ProcessInput Then obj.OnInput(_KeyboardState, _MouseState)
         Next

@@ -17,6 +17,12 @@ Public Class DataBankTests
         Assert.True(loaded.ContainsValue(Of String)("name"))
         Assert.False(loaded.ContainsValue(Of String)("score"))
         Assert.Equal(3, loaded.EntryCount())
+
+        ' Load builds only the types a bank of plain values is made of.
+        bank.SetValue("place", New Point(1, 2))
+        bank.Save(file)
+        Assert.Throws(Of SerializationException)(Function() DataBank.Load(file))
+        IO.File.Delete(file)
     End Sub
 
     <Fact>

@@ -18,13 +18,15 @@ Public Class EngineTests
         Dim a As New Recorder With {.Size = New Size(10, 10)}
         Dim b As New Recorder With {.Location = New Point(5, 5), .Size = New Size(10, 10)}
         Dim c As New Recorder With {.Location = New Point(30, 30), .Size = New Size(5, 5)}
+        ' d leaves the scene when it is told of its collision with c.
+        Dim d As New Recorder With {.Location = New Point(32, 32), .Size = New Size(5, 5), .Scene = engine.CurrentScene}
         Dim hud As New RecordingHud With {.Size = New Size(40, 40)}
-        engine.CurrentScene.GameObjects.AddRange({a, hud, b, c})
+        engine.CurrentScene.GameObjects.AddRange({a, hud, c, d, b})
 
         RunFrames(engine, Function() a.Collisions.Count >= 2)
         Assert.Equal({b, b}, a.Collisions.Take(2))
         Assert.Equal({a, a}, b.Collisions.Take(2))
-        Assert.Empty(c.Collisions)
+        Assert.Equal({d}, c.Collisions)
         Assert.Equal(0, hud.Told)
     End Sub
 

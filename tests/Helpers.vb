@@ -32,9 +32,12 @@ Public Class Recorder
     Inherits GameObject
     Public Collisions As New List(Of GameObject)
     Public Inputs As New List(Of KeyboardStateInfo)
+    ' When set, the recorder leaves this scene on its first collision.
+    Public Scene As GameScene
 
     Protected Overrides Sub OnCollision(other As GameObject)
         Collisions.Add(other)
+        If Scene IsNot Nothing Then Scene.GameObjects.Remove(Me)
     End Sub
 
     Protected Overrides Sub OnInput(keyboard As KeyboardStateInfo, mouse As MouseStateInfo)
