@@ -433,7 +433,7 @@ Public Structure KeyboardStateInfo
             Case Keys.OemQuotes : Me.OemQuotes = value : Me.Oem7 = value
             Case Keys.Oem7 : Me.Oem7 = value
             Case Keys.Oem8 : Me.Oem8 = value
-            Case Keys.OemBackslash : Me.Oem102 = value : Me.OemBackslash = value
+            Case Keys.Oem102 : Me.Oem102 = value : Me.OemBackslash = value
             Case Keys.OemBackslash : Me.OemBackslash = value
             Case Keys.ProcessKey : Me.ProcessKey = value
             Case Keys.Packet : Me.Packet = value
