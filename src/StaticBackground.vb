@@ -10,7 +10,6 @@ Public Class StaticBackground
             ' The whole source image is scaled to fill the canvas display rectangle, so its aspect
             ' ratio is not kept.
             e.PaintEventArgs.Graphics.DrawImage(img, rect, 0, 0, img.Width, img.Height, GraphicsUnit.Pixel)
-            img = Nothing
 
         End If
         MyBase.OnDraw(e)
